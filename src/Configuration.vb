@@ -200,14 +200,18 @@ Public Class Configuration
                 p.ResetDirtyFlag()
             Next
             'set access rights to everyone
-            Dim oSecur As System.Security.AccessControl.FileSecurity
-            oSecur = IO.File.GetAccessControl(Me.m_strConfigPath)
-            Dim sid As System.Security.Principal.SecurityIdentifier = New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
-            Dim rule As System.Security.AccessControl.FileSystemAccessRule
-            rule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
-            oSecur.AddAccessRule(rule)
-            Dim fi As New FileInfo(m_strConfigPath)
-            fi.SetAccessControl(oSecur)
+            Try
+                Dim oSecur As System.Security.AccessControl.FileSecurity
+                oSecur = IO.File.GetAccessControl(Me.m_strConfigPath)
+                Dim sid As System.Security.Principal.SecurityIdentifier = New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.WorldSid, Nothing)
+                Dim rule As System.Security.AccessControl.FileSystemAccessRule
+                rule = New System.Security.AccessControl.FileSystemAccessRule(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
+                oSecur.AddAccessRule(rule)
+                Dim fi As New FileInfo(m_strConfigPath)
+                fi.SetAccessControl(oSecur)
+            Catch ex As PlatformNotSupportedException
+                'platform can't set access rights
+            End Try
 
             iReturnValue = 0
         Else
@@ -238,6 +242,7 @@ Public Class Configuration
                 iReturnValue = -2
             Else
                 Me.Profiles.RemoveAt(iProfileIndex)
+                If (iProfileIndex < Me.m_iCurrentProfileIndex) Then Me.m_iCurrentProfileIndex -= 1
                 Me.Save()
                 'default return value
                 iReturnValue = 0

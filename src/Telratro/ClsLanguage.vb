@@ -234,8 +234,8 @@ Public Class ClsLanguage
 
     Private Function GetFilenameOnly(ByVal strFullFilename As String) As String
         Dim strReturnValue As String = ""
-        If strFullFilename.Contains("\") Then
-            Dim iLastpos As Integer = strFullFilename.LastIndexOf("\")
+        If strFullFilename.Contains(IO.Path.DirectorySeparatorChar) Then
+            Dim iLastpos As Integer = strFullFilename.LastIndexOf(IO.Path.DirectorySeparatorChar)
             If iLastpos + 1 < strFullFilename.Length Then
                 strReturnValue = strFullFilename.Substring(iLastpos + 1)
             End If

@@ -1,0 +1,15 @@
+Module TestFolders
+    'a fresh empty folder
+    Function NewFolder() As String
+        Dim strPath As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(strPath)
+        Return strPath
+    End Function
+
+    'PROGRAMDATA pointed at a fresh folder, as Configuration reads it
+    Function NewProgramData() As String
+        Dim strPath As String = NewFolder()
+        Environment.SetEnvironmentVariable("PROGRAMDATA", strPath)
+        Return strPath
+    End Function
+End Module
