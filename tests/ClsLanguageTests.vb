@@ -42,15 +42,17 @@ Public Class ClsLanguageTests
     End Sub
 
     <Fact>
-    Sub LocalLanguageListNamesBothFoldersOnceSorted()
+    Sub LocalLanguageListNamesBothFoldersOnceSortedAndLoadsAgain()
         Dim strFolder As String = NewFolder()
         Dim oLanguage As New ClsLanguage(strFolder)
         oLanguage.CleanUpDownloadedLngFiles()
-        WriteLng(strFolder, "German", "")
+        WriteLng(strFolder, "German", "TITLE : Profile")
         WriteLng(strFolder, "English", "")
         WriteLng(m_strDownloadFolder, "English", "")
         WriteLng(m_strDownloadFolder, "Danish", "")
         Assert.Equal({"danish", "english", "german"}, oLanguage.GetLocalLanguageList())
+        oLanguage.LoadLanguage("german")
+        Assert.Equal("Profile", oLanguage.GetText("TITLE"))
         oLanguage.CleanUpDownloadedLngFiles()
     End Sub
 

@@ -68,13 +68,26 @@ Public Class ClsLanguage
         Dim strFullPath As String
         strFullPath = m_strAlternativePath
 
-        If IO.File.Exists(strFullPath & "\" & strSelectedLanguage & ".lng") Then
-            strReturnPath = strFullPath & "\" & strSelectedLanguage & ".lng"
+        If IO.File.Exists(GetLngFile(strFullPath, strSelectedLanguage)) Then
+            strReturnPath = GetLngFile(strFullPath, strSelectedLanguage)
         Else
-            strReturnPath = m_strLanguageFileFolder & "\" & strSelectedLanguage & ".lng"
+            strReturnPath = GetLngFile(m_strLanguageFileFolder, strSelectedLanguage)
         End If
         Return strReturnPath
 
+    End Function
+
+    'the folder's language file, whatever the case of its name
+    Private Function GetLngFile(ByVal strFolder As String, ByVal strLanguage As String) As String
+        Dim strReturnPath As String = strFolder & "\" & strLanguage & ".lng"
+        If IO.Directory.Exists(strFolder) Then
+            For Each strFile As String In IO.Directory.GetFiles(strFolder, "*.lng")
+                If (String.Compare(GetFilenameOnly(strFile), strLanguage & ".lng", True) = 0) Then
+                    strReturnPath = strFile
+                End If
+            Next
+        End If
+        Return strReturnPath
     End Function
 
     Private Function LoadLanguageFile() As Boolean
