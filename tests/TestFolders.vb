@@ -7,9 +7,7 @@ Module TestFolders
     End Function
 
     'PROGRAMDATA pointed at a fresh folder, as Configuration reads it
-    Function NewProgramData() As String
-        Dim strPath As String = NewFolder()
-        Environment.SetEnvironmentVariable("PROGRAMDATA", strPath)
-        Return strPath
-    End Function
+    Sub NewProgramData()
+        Environment.SetEnvironmentVariable("PROGRAMDATA", NewFolder())
+    End Sub
 End Module
