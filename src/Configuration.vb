@@ -155,6 +155,7 @@ Public Class Configuration
                 Me.CloneFrom(anotherObject)
                 m_bDirty = False
             End Using
+            iReturnValue = 0
         End If
         Return iReturnValue
     End Function
@@ -243,6 +244,7 @@ Public Class Configuration
             Else
                 Me.Profiles.RemoveAt(iProfileIndex)
                 If (iProfileIndex < Me.m_iCurrentProfileIndex) Then Me.m_iCurrentProfileIndex -= 1
+                m_bDirty = True
                 Me.Save()
                 'default return value
                 iReturnValue = 0

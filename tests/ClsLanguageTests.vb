@@ -53,6 +53,7 @@ Public Class ClsLanguageTests
         Assert.Equal({"danish", "english", "german"}, oLanguage.GetLocalLanguageList())
         oLanguage.LoadLanguage("german")
         Assert.Equal("Profile", oLanguage.GetText("TITLE"))
+        Assert.Equal({"danish", "english"}, New ClsLanguage().GetLocalLanguageList())
         oLanguage.CleanUpDownloadedLngFiles()
     End Sub
 

@@ -48,6 +48,7 @@ Public Class ConfigurationTests
         oConfig.AddProfile("A")
         oConfig.AddProfile("B")
         oConfig.CurrentProfileIndex = 2
+        Assert.Equal(0, oConfig.Save())
         Assert.Equal(-2, oConfig.DeleteProfile(2))
         Assert.Equal(-1, oConfig.DeleteProfile(3))
         Assert.Equal(-1, oConfig.DeleteProfile(-1))

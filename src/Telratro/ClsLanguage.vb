@@ -187,6 +187,7 @@ Public Class ClsLanguage
         ' if we define no language path we use the default alternative path
         m_LanguageDictionary = New Dictionary(Of String, String)
         m_strAlternativePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\Telratro\Sceye6th"
+        m_strLanguageFileFolder = m_strAlternativePath
         If IO.Directory.Exists(m_strAlternativePath) = False Then
             IO.Directory.CreateDirectory(m_strAlternativePath)
         End If
