@@ -99,7 +99,6 @@ Public Class ClsLanguage
         'load the language file
         Dim iCount As Integer
         Dim iPos As Integer
-        Dim y As Char = ":"
         Dim strArray(1) As String
         If (IO.File.Exists(strCurrentLanguageFilePath) = True) Then
             'Parse the language file
@@ -111,8 +110,6 @@ Public Class ClsLanguage
                     If (strline.Length > 0) Then
                         iPos = 0
                         If (strline.Contains(":")) Then
-                            Dim strTextKey As String
-                            Dim strTextValue As String
                             iPos = strline.IndexOf(":")
                             strArray(0) = strline.Substring(0, iPos)
                             strArray(1) = strline.Substring(iPos + 1)
