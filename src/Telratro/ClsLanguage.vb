@@ -65,11 +65,8 @@ Public Class ClsLanguage
         Dim strReturnPath As String = ""
 
 
-        Dim strFullPath As String
-        strFullPath = m_strAlternativePath
-
-        If IO.File.Exists(GetLngFile(strFullPath, strSelectedLanguage)) Then
-            strReturnPath = GetLngFile(strFullPath, strSelectedLanguage)
+        If IO.File.Exists(GetLngFile(m_strAlternativePath, strSelectedLanguage)) Then
+            strReturnPath = GetLngFile(m_strAlternativePath, strSelectedLanguage)
         Else
             strReturnPath = GetLngFile(m_strLanguageFileFolder, strSelectedLanguage)
         End If
