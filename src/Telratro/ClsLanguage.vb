@@ -201,15 +201,15 @@ Public Class ClsLanguage
 #Region "Language List"
     Public Function GetLocalLanguageList() As List(Of String)
 
-        Dim FilePaths As New List(Of String)
+        Dim LanguageNames As New List(Of String)
 
         For Each filen As String In System.IO.Directory.GetFiles(m_strLanguageFileFolder, "*.lng")
             Dim file As String = GetFilenameOnly(filen)
             If (file.Trim.Length > 0) Then
                 file = file.ToLower()
                 file = file.Replace(".lng", "")
-                If Not FilePaths.Contains(file) Then
-                    FilePaths.Add(file)
+                If Not LanguageNames.Contains(file) Then
+                    LanguageNames.Add(file)
                 End If
             End If
         Next
@@ -220,14 +220,14 @@ Public Class ClsLanguage
                 If (file.Trim.Length > 0) Then
                     file = file.ToLower()
                     file = file.Replace(".lng", "")
-                    If Not FilePaths.Contains(file) Then
-                        FilePaths.Add(file)
+                    If Not LanguageNames.Contains(file) Then
+                        LanguageNames.Add(file)
                     End If
                 End If
             Next
         End If
-        FilePaths.Sort()
-        Return FilePaths
+        LanguageNames.Sort()
+        Return LanguageNames
 
     End Function
 
